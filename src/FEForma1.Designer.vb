@@ -48,6 +48,9 @@ Partial Class FEForma1
         Me.ProgramToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ProgrammDatenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.UserDatenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ExportBilddatenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeleteCacheToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.StartBratatorFitschenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EditToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopyToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PasteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -192,7 +195,7 @@ Partial Class FEForma1
         '
         'FileToolStripMenuItem
         '
-        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolStripSeparator, Me.PageSetupToolStripMenuItem, Me.PrintPreviewToolStripMenuItem, Me.PrintToolStripMenuItem, Me.ToolStripSeparator5, Me.ProgrammVerzeichnisseToolStripMenuItem, Me.EinstellungenToolStripMenuItem, Me.ToolStripSeparator1, Me.ExitToolStripMenuItem})
+        Me.FileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.toolStripSeparator, Me.PageSetupToolStripMenuItem, Me.PrintPreviewToolStripMenuItem, Me.PrintToolStripMenuItem, Me.ToolStripSeparator5, Me.ProgrammVerzeichnisseToolStripMenuItem, Me.EinstellungenToolStripMenuItem, Me.ExportBilddatenToolStripMenuItem, Me.DeleteCacheToolStripMenuItem, Me.StartBratatorFitschenToolStripMenuItem, Me.ToolStripSeparator1, Me.ExitToolStripMenuItem})
         Me.FileToolStripMenuItem.Name = "FileToolStripMenuItem"
         resources.ApplyResources(Me.FileToolStripMenuItem, "FileToolStripMenuItem")
         '
@@ -225,6 +228,21 @@ Partial Class FEForma1
         '
         Me.EinstellungenToolStripMenuItem.Name = "EinstellungenToolStripMenuItem"
         resources.ApplyResources(Me.EinstellungenToolStripMenuItem, "EinstellungenToolStripMenuItem")
+        '
+        'ExportBilddatenToolStripMenuItem
+        '
+        Me.ExportBilddatenToolStripMenuItem.Name = "ExportBilddatenToolStripMenuItem"
+        resources.ApplyResources(Me.ExportBilddatenToolStripMenuItem, "ExportBilddatenToolStripMenuItem")
+        '
+        'DeleteCacheToolStripMenuItem
+        '
+        Me.DeleteCacheToolStripMenuItem.Name = "DeleteCacheToolStripMenuItem"
+        resources.ApplyResources(Me.DeleteCacheToolStripMenuItem, "DeleteCacheToolStripMenuItem")
+        '
+        'StartBratatorFitschenToolStripMenuItem
+        '
+        Me.StartBratatorFitschenToolStripMenuItem.Name = "StartBratatorFitschenToolStripMenuItem"
+        resources.ApplyResources(Me.StartBratatorFitschenToolStripMenuItem, "StartBratatorFitschenToolStripMenuItem")
         '
         'ToolStripSeparator1
         '
@@ -565,5 +583,8 @@ Partial Class FEForma1
     Friend WithEvents ProgramToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ProgrammDatenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UserDatenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportBilddatenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteCacheToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StartBratatorFitschenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

@@ -327,11 +327,11 @@ Public Class FEForma1
         Process.Start(winurl)
     End Sub
 
-    Private Sub DeleteCacheToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub DeleteCacheToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DeleteCacheToolStripMenuItem.Click
         StartMain.Sett.DeleteCache = True
     End Sub
 
-    Private Sub StartBratatorFitschenToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub StartBratatorFitschenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles StartBratatorFitschenToolStripMenuItem.Click
         StartMain.ExecCmd(Path.Combine(StartMain.Sett.PRGDir, StartMain.Sett.OrigPrg), "", "")
     End Sub
 
@@ -859,7 +859,7 @@ Public Class FEForma1
         End If
     End Sub
 
-    Private Sub ExportBilddatenToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ExportBilddatenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportBilddatenToolStripMenuItem.Click
         Dim exp = New ExportPictureData("bratatorpic.csv")
         setmessage("Export Bild Informationen...")
         Cursor = Cursors.WaitCursor

@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports System.IO
 Imports System.Runtime.Serialization.Formatters
 Imports System.Runtime.Serialization.Formatters.Binary
+Namespace Global.LfUtilities
 Module LFUtil
     Private log4 As log4net.ILog = log4net.LogManager.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType)
     Sub mainu()
@@ -1297,3 +1298,4 @@ endd:
 
 
 End Module
+End Namespace

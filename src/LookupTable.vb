@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports LfUtilities
 Imports LfUtilities.Util
 Imports log4net
 Imports System.Reflection

@@ -150,6 +150,13 @@ Module StartMain
     ''' Application.Exit is always reached.
     ''' </summary>
     Public Sub ExitApplication()
+        ' With DeleteCache set, the full-text index is built anew from the database at the next
+        ' start.
+        If Sett.DeleteCache Then
+            For Each f As String In {"ftidx.dat", "ftwordfreq.dat", "ftidLatName.dat"}
+                System.IO.File.Delete(System.IO.Path.Combine(PrgDataDir, f))
+            Next
+        End If
         Try
             FEForma1.Close()
         Catch ex As Exception
@@ -420,6 +427,9 @@ Module StartMain
     ''' </summary>
     Public Sub Main()
 
+        ' .NET keeps only the last ThreadException handler added, Mono keeps them all: the earlier
+        ' ones, such as the application framework's, are dropped so that this one alone handles.
+        GetType(Application).GetField("ThreadException", BindingFlags.NonPublic Or BindingFlags.Static)?.SetValue(Nothing, Nothing)
         AddHandler Application.ThreadException, AddressOf app_ThreadException
         Application.OnThreadException(New System.IO.InvalidDataException("There"))
         If Not Exists(PrgDataDir) Then

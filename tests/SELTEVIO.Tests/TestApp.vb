@@ -1,0 +1,46 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(CollectionBehavior.CollectionPerAssembly)>
+
+''' <summary>
+''' Starts the program once, as its Startup event does, and shows its main window.
+''' </summary>
+Friend Module TestApp
+    Private started As Boolean
+
+    Friend Function Main1() As SELTEVIO.FEForma1
+        If Not started Then
+            started = True
+            SELTEVIO.StartMain.Main()
+            Global.SELTEVIO.My.Forms.FEForma1.Show()
+        End If
+        Return Global.SELTEVIO.My.Forms.FEForma1
+    End Function
+
+    ''' <summary>
+    ''' Raises a control's protected event method, as a mouse action would.
+    ''' </summary>
+    Friend Sub Raise(c As Control, method As String, e As EventArgs)
+        c.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>
+    ''' Runs look on the modal dialog that the next action opens, then closes it.
+    ''' </summary>
+    Friend Sub OnDialog(Of T As Form)(look As Action(Of T))
+        Dim tm As New Timer With {.Interval = 300}
+        AddHandler tm.Tick, Sub()
+                                Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault
+                                If f IsNot Nothing AndAlso f.Visible Then
+                                    tm.Stop()
+                                    look(f)
+                                    f.Close()
+                                End If
+                            End Sub
+        tm.Start()
+    End Sub
+
+    Friend Function SelectedText(lb As ListBox) As String
+        Return lb.GetItemText(lb.SelectedItem)
+    End Function
+End Module
