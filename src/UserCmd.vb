@@ -17,11 +17,7 @@ Public Class UserCmd
         Me.template = template
     End Sub
 
-    Public Function GetCommandText() As String
-        Return Replace(template, "xxPx", System.Net.WebUtility.UrlEncode(ParProperty))
-    End Function
-
     Public Sub ExecUserCmd()
-        If cmdType = "LINK" Then Process.Start(GetCommandText())
+        If cmdType = "LINK" Then Process.Start(Replace(template, "xxPx", System.Net.WebUtility.UrlEncode(ParProperty)))
     End Sub
 End Class
