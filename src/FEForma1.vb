@@ -276,7 +276,11 @@ Public Class FEForma1
     End Sub
 
     Private Sub PrintPreviewToolStripMenuItem_Click(ByVal sender As Object, e As EventArgs) Handles PrintPreviewToolStripMenuItem.Click
+        ' Mono's preview leaves its own controller on the document; it is put back so that the next
+        ' print goes to the printer.
+        Dim controller As PrintController = PrintDocument1.PrintController
         PrintPreviewDialog1.ShowDialog()
+        PrintDocument1.PrintController = controller
     End Sub
 
     Private Sub PrintToolStripMenuItem_Click(ByVal sender As Object, e As EventArgs) Handles PrintToolStripMenuItem.Click

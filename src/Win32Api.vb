@@ -21,9 +21,12 @@ Public Class Win32Api
         Dim t As String = rtb.Text.Substring(charFrom, charTo - charFrom)
         Dim fitted As Integer
         Dim lines As Integer
-        Dim area As New SizeF(e.MarginBounds.Width, e.MarginBounds.Height)
-        e.Graphics.MeasureString(t, rtb.Font, area, StringFormat.GenericDefault, fitted, lines)
-        e.Graphics.DrawString(t.Substring(0, fitted), rtb.Font, Brushes.Black, e.MarginBounds, StringFormat.GenericDefault)
+        ' Laid out in points, the margins (hundredths of an inch) turned into points: Mono's printer
+        ' graphics place text in Display units as if they were points.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        Dim m As New RectangleF(e.MarginBounds.X * 0.72F, e.MarginBounds.Y * 0.72F, e.MarginBounds.Width * 0.72F, e.MarginBounds.Height * 0.72F)
+        e.Graphics.MeasureString(t, rtb.Font, m.Size, StringFormat.GenericDefault, fitted, lines)
+        e.Graphics.DrawString(t.Substring(0, fitted), rtb.Font, Brushes.Black, m, StringFormat.GenericDefault)
         ' A page that takes no character ends the print, so it cannot run on forever.
         If fitted = 0 Then Return charTo
         Return charFrom + fitted

@@ -28,4 +28,56 @@ Public Class MenuJobTests
         Assert.True(starts.Count > 1)
         Assert.True(starts.Skip(1).All(Function(s) rtb.Text(s - 1) = vbLf))
     End Sub
+
+    <Fact>
+    Public Sub PrintPreview_LeavesTheNextPrintToThePrinter()
+        Dim controller = f.PrintDocument1.PrintController
+        OnDialog(Of PrintPreviewDialog)(Sub(d) Assert.Same(f.PrintDocument1, d.Document))
+        f.PrintPreviewToolStripMenuItem.PerformClick()
+        Assert.Same(controller, f.PrintDocument1.PrintController)
+    End Sub
+
+    <Fact>
+    Public Sub DeleteCache_RemovesTheIndexFilesAtExit()
+        Dim files = {"ftidx.dat", "ftwordfreq.dat", "ftidLatName.dat"}.Select(Function(n) Path.Combine(StartMain.PrgDataDir, n)).ToList()
+        Assert.All(files, Sub(p) Assert.True(File.Exists(p)))
+        f.DeleteCacheToolStripMenuItem.PerformClick()
+        f.ExitToolStripMenuItem.PerformClick()
+        ' Takes the quit message that Application.Exit posts, so that later tests open their windows.
+        Application.DoEvents()
+        StartMain.Sett.DeleteCache = False
+        Assert.All(files, Sub(p) Assert.False(File.Exists(p)))
+    End Sub
+
+    <Fact>
+    Public Sub Folders_AreHandedToExplorer()
+        File.Delete("opened.log")
+        f.ProgramToolStripMenuItem.PerformClick()
+        f.ProgrammDatenToolStripMenuItem.PerformClick()
+        f.UserDatenToolStripMenuItem.PerformClick()
+        Dim lines As String() = Opened("opened.log", 3)
+        ' Mono parses the arguments as a shell does, so the backslashes in the folders drop out.
+        For Each d As String In {StartMain.Sett.HomeDir, StartMain.PrgDataDir, StartMain.UserDataDir}
+            Assert.Contains(lines, Function(l) l.EndsWith(" explorer.exe " & d.Replace("\", "")))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub OriginalFrontEnd_StartsOrigAppInTheDataFolder()
+        Dim log As String = Path.Combine(StartMain.Sett.PRGDir, "opened.log")
+        File.Delete(log)
+        f.StartBratatorFitschenToolStripMenuItem.PerformClick()
+        Assert.EndsWith(" Bratator Fitschen.exe ", Opened(log, 1).Single())
+    End Sub
+
+    ''' <summary>
+    ''' The lines that the stand-in desktop program wrote to its log, once there are count of them.
+    ''' </summary>
+    Private Function Opened(log As String, count As Integer) As String()
+        For i As Integer = 1 To 100
+            If File.Exists(log) AndAlso File.ReadAllLines(log).Length >= count Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return File.ReadAllLines(log)
+    End Function
 End Class

@@ -12,8 +12,9 @@ Friend Module TestApp
         If Not started Then
             started = True
             SELTEVIO.StartMain.Main()
-            Global.SELTEVIO.My.Forms.FEForma1.Show()
         End If
+        ' Shown again after a test has quit the program.
+        If Not Global.SELTEVIO.My.Forms.FEForma1.Visible Then Global.SELTEVIO.My.Forms.FEForma1.Show()
         Return Global.SELTEVIO.My.Forms.FEForma1
     End Function
 
