@@ -30,7 +30,7 @@ Public Class FEForma3
             Dim nr As Short = CShort(ge.BildKey1Property)
             Dim f As String = StartMain.Bb.GetBildFileName(nr)
             lbPlate.Text = StartMain.Bb.GetBildText(nr)
-            If File.Exists(f) Then PictureBox1.ImageLocation = f
+            If File.Exists(f) Then PictureBox1.Load(f)
         End If
     End Sub
 

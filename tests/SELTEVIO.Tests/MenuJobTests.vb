@@ -40,6 +40,8 @@ Public Class MenuJobTests
     <Fact>
     Public Sub DeleteCache_RemovesTheIndexFilesAtExit()
         Dim files = {"ftidx.dat", "ftwordfreq.dat", "ftidLatName.dat"}.Select(Function(n) Path.Combine(StartMain.PrgDataDir, n)).ToList()
+        ' The first search of the run writes the index files.
+        f.btSearch.PerformClick()
         Assert.All(files, Sub(p) Assert.True(File.Exists(p)))
         f.DeleteCacheToolStripMenuItem.PerformClick()
         f.ExitToolStripMenuItem.PerformClick()
@@ -52,10 +54,12 @@ Public Class MenuJobTests
     <Fact>
     Public Sub Folders_AreHandedToExplorer()
         File.Delete("opened.log")
-        f.ProgramToolStripMenuItem.PerformClick()
-        f.ProgrammDatenToolStripMenuItem.PerformClick()
-        f.UserDatenToolStripMenuItem.PerformClick()
-        Dim lines As String() = Opened("opened.log", 3)
+        ' One at a time: the stand-ins' appends to one log could overwrite each other.
+        Dim lines As String() = {}
+        For Each item As ToolStripMenuItem In {f.ProgramToolStripMenuItem, f.ProgrammDatenToolStripMenuItem, f.UserDatenToolStripMenuItem}
+            item.PerformClick()
+            lines = Opened("opened.log", lines.Length + 1)
+        Next
         ' Mono parses the arguments as a shell does, so the backslashes in the folders drop out.
         For Each d As String In {StartMain.Sett.HomeDir, StartMain.PrgDataDir, StartMain.UserDataDir}
             Assert.Contains(lines, Function(l) l.EndsWith(" explorer.exe " & d.Replace("\", "")))

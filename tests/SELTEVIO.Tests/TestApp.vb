@@ -11,6 +11,9 @@ Friend Module TestApp
     Friend Function Main1() As SELTEVIO.FEForma1
         If Not started Then
             started = True
+            ' Mono 6.8 may abort at exit when xunit's shutdown watchdog starts the process's first
+            ' threading timer just then; one started here spares the watchdog that start.
+            Threading.Tasks.Task.Delay(1).Wait()
             SELTEVIO.StartMain.Main()
         End If
         ' Shown again after a test has quit the program.
