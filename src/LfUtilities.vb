@@ -125,11 +125,7 @@ Namespace Global.LfUtilities
         ''' The first file of that name in the folder or below it, or Nothing.
         ''' </summary>
         Public Shared Function lf_FindFileInfo(ByVal folder As String, ByVal fileName As String) As FileInfo
-            Try
-                Return New DirectoryInfo(folder).GetFiles(fileName, SearchOption.AllDirectories).FirstOrDefault
-            Catch ex As Exception
-                Return Nothing
-            End Try
+            Return LFUtil.lf_DoRecursiveFileSearch(folder, fileName)
         End Function
     End Class
 
