@@ -307,7 +307,7 @@ Public Class DBUtil
     '-------------------------------------------------------------------------------
     ' get value from reader, use field number as index
     '-------------------------------------------------------------------------------
-    Public Function GetValueLong(ByRef dr As DbDataReader, ByVal k As Int32) As String
+    Public Function GetValueLong(ByRef dr As DbDataReader, ByVal k As Int32) As Long
         Dim val As Long = 0
         If (dr.HasRows AndAlso Not IsEmpty(dr(k))) Then val = dr(k)
         Return (val)
@@ -320,8 +320,11 @@ Public Class DBUtil
         Dim lst As New List(Of String)
         Dim sval As String = ""
 
-        Dim dr As DbDataReader = GetDataReader(sql)
         Me.InitErrorMsg()
+        Dim dr As DbDataReader = GetDataReader(sql)
+        ' A failed query returns an empty list; ErrorFlagProperty tells it apart from an empty
+        ' result.
+        If dr Is Nothing Then Return lst
 
         ' Without cn, the first column is read; each value is trimmed.
         If (IsEmpty(cn)) Then
@@ -438,9 +441,9 @@ Public Class DBUtil
 
             lrec.Add(rec)
             rc = rc + 1
-            ' The count is checked after the record is added, so at most maxr + 1 records are
-            ' returned, 50001 with the default.
-            If rc > maxr Then Exit While
+            ' The count is checked after the record is added, so at most maxr records are
+            ' returned, 50000 with the default.
+            If rc >= maxr Then Exit While
         End While
 
         dr.Close()
@@ -491,6 +494,7 @@ Public Class DBUtil
             Next
             dr.Close()
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             log4.Error("Error in DBUtil.GetStringNamedRecord: " & ex.Message)
             If StopOnErrFlagProperty Then
                 MsgBox(ex.Message)
@@ -508,6 +512,8 @@ Public Class DBUtil
         Me.InitErrorMsg()
         Dim sval As String = ""
         Dim dr As DbDataReader = GetDataReader(sql)
+        ' A failed query returns an empty record; ErrorFlagProperty tells.
+        If dr Is Nothing Then Return New List(Of String)
         ' Reads only the first row; values are looked up by name in cn order and trimmed.
         dr.Read()
         Dim rec As New List(Of String)
@@ -547,6 +553,8 @@ Public Class DBUtil
             dr = GetDataReader()
         End If
 
+        ' A failed query returns an empty record; ErrorFlagProperty tells.
+        If dr Is Nothing Then Return New List(Of Object)
         dr.Read()
         Dim rec As New List(Of Object)
         For Each na In cn
@@ -733,13 +741,13 @@ Public Class DBUtil
 
     Public Shared Function GetDBFormat(ByVal nettype As Type) As String
         Dim dbt As String = ""
-        ' Maps a .NET type name to a column type declaration. Any name not listed, INT64 and
-        ' BOOLEAN included, becomes VARCHAR(100).
+        ' Maps a .NET type name to a column type declaration. Any name not listed, BOOLEAN
+        ' included, becomes VARCHAR(100).
         Dim netname As String = nettype.Name.ToUpper.Trim
         Select Case netname
             Case "STRING", "CHAR", "BYTE", "CHARACTER"
                 dbt = "VARCHAR(100)"
-            Case "INT16", "INT32", "SHORT", "LONG", "INTEGER"
+            Case "INT16", "INT32", "INT64", "SHORT", "LONG", "INTEGER"
                 dbt = "DECIMAL(20)"
             Case "DOUBLE", "SINGLE", "DECIMAL"
                 dbt = "DOUBLE"
@@ -821,12 +829,12 @@ Public Class DBUtil
                     dt = CDate(value)
                     sret = sdelim & dt.ToString("HH:mm:ss") & sdelim
                 Case Else
-                    ' .NET type names not listed here, such as INT64 or BOOLEAN, reach Case Else
-                    ' and are quoted like text.
+                    ' .NET type names not listed here, such as BOOLEAN, reach Case Else and are
+                    ' quoted like text.
                     Select Case netname
                         Case "STRING", "CHAR", "BYTE", "CHARACTER"
                             sret = sdelim & value.ToString.Trim & sdelim
-                        Case "INT16", "INT32", "SHORT", "LONG", "INTEGER"
+                        Case "INT16", "INT32", "INT64", "SHORT", "LONG", "INTEGER"
                             sret = CStr(value)
                         Case "DOUBLE", "SINGLE", "DECIMAL"
                             sret = CStr(value)
@@ -912,7 +920,7 @@ Public Class DBUtil
                     Select Case netname
                         Case "STRING", "CHAR", "BYTE", "CHARACTER"
                             sret = value.ToString.Trim
-                        Case "INT16", "INT32", "SHORT", "LONG", "INTEGER"
+                        Case "INT16", "INT32", "INT64", "SHORT", "LONG", "INTEGER"
                             sret = CStr(value)
                         Case "DOUBLE", "SINGLE", "DECIMAL"
                             sret = CStr(value)

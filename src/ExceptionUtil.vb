@@ -6,6 +6,7 @@ Public Class ExceptionUtil
         f = New FEShowException(exc, "Message", remarks)
         ' Modal, so this returns only after the user closes the error form.
         f.ShowDialog()
+        f.Dispose()
     End Sub
     Public Shared Sub ShowMessage(ByVal txt As String)
         MessageBox.Show(txt)

@@ -22,26 +22,29 @@ Public Class ExportPictureData
         Dim us As String = ""
         ' Open File
         daten.OpenfileForWrite(fileName, "", False, Nothing)
-        ' Fetch all SpecInfos
-        Dim spli As List(Of SpecInfo) = StartMain.Pi.GetListOfSpecinfo("")
+        Try
+            ' Fetch all SpecInfos
+            Dim spli As List(Of SpecInfo) = StartMain.Pi.GetListOfSpecinfo("")
 
-        ' Write a Header
-        us = "SourceDBCode,ObjectShortName,ObjectLongName,PicturePath,PictureFileName,Location,PictureTimestamp,Link1Key"
-        ' Column order here must match the field order in each row below.
-        daten.PutLine(us)
-        ' Create a pass through all Specinfos
-        For Each sp As SpecInfo In spli
-            ' Fetch Bestimmungsbilder
-            For Each bilder As SpecInfo.Bild In sp.BildListeProperty
-                ' Write all Pintures
-                us = JoinE(New String() {"SCHFIT", sp.LnameProperty, sp.LnameVollstProperty, bilder.Pfad, bilder.Name, bilder.Fundort, bilder.Datum, CStr(sp.IdProperty)}, ",", Chr(34), "T")
+            ' Write a Header
+            us = "SourceDBCode,ObjectShortName,ObjectLongName,PicturePath,PictureFileName,Location,PictureTimestamp,Link1Key"
+            ' Column order here must match the field order in each row below.
+            daten.PutLine(us)
+            ' Create a pass through all Specinfos
+            For Each sp As SpecInfo In spli
+                ' Fetch Bestimmungsbilder
+                For Each bilder As SpecInfo.Bild In sp.BildListeProperty
+                    ' Write all Pintures
+                    us = JoinE(New String() {"SCHFIT", sp.LnameProperty, sp.LnameVollstProperty, bilder.Pfad, bilder.Name, bilder.Fundort, bilder.Datum, CStr(sp.IdProperty)}, ",", Chr(34), "T")
 
-                ' Species without pictures add no rows, and the species ID repeats on each of its
-                ' pictures.
-                daten.PutLine(us)
+                    ' Species without pictures add no rows, and the species ID repeats on each of its
+                    ' pictures.
+                    daten.PutLine(us)
+                Next
             Next
-        Next
-        daten.CloseFile()
+        Finally
+            daten.CloseFile()
+        End Try
     End Sub
 
 End Class

@@ -106,12 +106,13 @@ Public Class FEForma1
             lbSpec.Hide()
             lbSpec.DataSource = Nothing
             StartMain.Pi.setfilter(nullflt)
-            lbIndex.Show()
-            lbSpec.Show()
-            Cursor = Cursors.Default
         Catch ex As Exception
             log4.Error("Error in ResetFlt: " & ex.Message)
             errmessage(ex)
+        Finally
+            lbIndex.Show()
+            lbSpec.Show()
+            Cursor = Cursors.Default
         End Try
         lbIndex.SelectedIndex = -1
     End Sub
@@ -544,7 +545,12 @@ Public Class FEForma1
     End Sub
 
     Private Sub initPictureList()
+        Dim oldpbs = FlowLayoutPanel1.Controls.OfType(Of PictureBox).ToList
         FlowLayoutPanel1.Controls.Clear()
+        For Each pb In oldpbs
+            Util.DisposeIfNotNull(pb.Image)
+            pb.Dispose()
+        Next
     End Sub
 
     Private Sub PictureBoxClick(sender As Object, e As EventArgs)
@@ -663,8 +669,8 @@ Public Class FEForma1
 
             ' ' Select the word that was found
             rtb.SelectionStart = lFindRtn
-            ' The selection covers the match plus the next character.
-            rtb.SelectionLength = lLen + 1
+            ' The selection covers the match.
+            rtb.SelectionLength = lLen
 
             ' ' Set the color for highlighting
             rtb.SelectionBackColor = lColor

@@ -8,8 +8,8 @@ Partial Class FEPict
         Try
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
-                LfUtilities.Util.DisposeIfNotNull(origImg)
             End If
+            If disposing Then LfUtilities.Util.DisposeIfNotNull(origImg)
         Finally
             MyBase.Dispose(disposing)
         End Try

@@ -75,8 +75,10 @@ Public Class FEPict
                     Util.DisposeIfNotNull(gr)
             End Select
 
-            'Assign the new image to the PictureBox
+            'Assign the new image to the PictureBox; a scaled copy it showed before is released
+            Dim oldbmp As Image = picBox.Image
             picBox.Image = newbmp
+            If oldbmp IsNot Nothing AndAlso oldbmp IsNot origImg Then oldbmp.Dispose()
         Catch ex As Exception
             log4.Error("Error in FEPict.sizeImage: " & ex.Message)
             MsgBox(ex.ToString())

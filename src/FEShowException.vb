@@ -60,7 +60,8 @@ Public Class FEShowException
     End Sub
 
     Private Sub FEShowException_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ComboBox1.SelectedIndex = 0
+        ' The view chosen in the constructor stays.
+        If ComboBox1.SelectedIndex < 0 Then ComboBox1.SelectedIndex = 0
     End Sub
 
     ''' <summary>
@@ -160,6 +161,7 @@ Public Class FEShowException
         ' Each nested dialog starts on Message and can open the next level in turn.
         Dim frv As New FEShowException(ez)
         frv.ShowDialog()
+        frv.Dispose()
 
     End Sub
 

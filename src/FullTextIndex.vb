@@ -65,14 +65,18 @@ Public Class FullTextIndex
         ' size checks in deSerialize.
         deSerialize()
         If Not _dataLoadedFlag Then
+            ' The rebuild starts empty, not on what an incomplete cache left.
+            _wordfreq = New Dictionary(Of String, Integer)
+            _idx = New Dictionary(Of String, List(Of Int32))
+            ReDim _idLatName(6000)
             buildIndex()
         End If
 
     End Sub
     Private Sub addToResultSet(srlist As List(Of Int32))
-        ' An empty list counts as no term seen yet, so the first term seeds the set and each later
-        ' term narrows it by intersection.
-        If _searchIdList.Count = 0 Then
+        ' Nothing means no term seen yet, so the first term seeds the set and each later term
+        ' narrows it by intersection; a term that matches nothing empties it.
+        If _searchIdList Is Nothing Then
             _searchIdList = srlist
         Else
             _searchIdList = _searchIdList.Intersect(srlist).ToList
@@ -119,7 +123,7 @@ Public Class FullTextIndex
         Next
         If Not found Then
             'search for chars contained in s
-            sr = New Regex(s)
+            sr = New Regex(Regex.Escape(s))
             mcol = From w In _wordfreq.Keys.ToList Select New With {.w = w, .matches = sr.Matches(w)}
             mc2 = From m In mcol Where m.matches.Count > 0 Select m.w
             For Each w As String In mc2
@@ -135,7 +139,7 @@ Public Class FullTextIndex
         q = LfUtilities.LFUtil.lf_AlltrimSet(q, " " & Microsoft.VisualBasic.vbCrLf & Microsoft.VisualBasic.vbTab)
         Dim qterms = q.Split(New Char() {" "c})
         Dim srlist As List(Of Int32)
-        _searchIdList = New List(Of Int32)
+        _searchIdList = Nothing
         ' Index keys are upper case, so terms are upper-cased; terms under 3 characters, including
         ' empty ones from repeated spaces, are ignored.
         For Each qterm As String In qterms
@@ -151,7 +155,7 @@ Public Class FullTextIndex
                 End If
             End If
         Next
-        createResultSet(_searchIdList)
+        createResultSet(If(_searchIdList, New List(Of Int32)))
 
     End Sub
     Private Sub updCount(w As String)

@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports System.IO
 Imports System.Runtime.Serialization.Formatters
 Imports System.Runtime.Serialization.Formatters.Binary
+Imports System.Runtime.Serialization
 Namespace Global.LfUtilities
 Module LFUtil
     Private log4 As log4net.ILog = log4net.LogManager.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType)
@@ -269,7 +270,7 @@ Module LFUtil
         On Error GoTo endd
         Dim i As Integer
         Dim res As String
-        res = s
+        res = ""
         For i = 1 To N
             res = res & s
         Next
@@ -431,7 +432,7 @@ endd:
         ls = s
         If Mid(ls, pos1, 1) = csdl Then
             eofstr = lf_GetEofString(ls, pos1 + 1, csdl)
-            If eofstr = 0 Then
+            If eofstr <= 0 Then
                 token = Mid(ls, pos1 + 1)
                 eofstr = -1
             Else
@@ -478,9 +479,10 @@ endd:
             If nocc = 1 Then
                 lf_Instr = InStrRev(s, ss, startpos, c)
             Else
-                ipos1 = startpos
+                ' Each further pass looks only left of the last hit; a hit at 1 leaves none.
+                ipos1 = startpos + 1
                 Do
-                    ipos1 = InStrRev(s, ss, ipos1, c)
+                    ipos1 = If(ipos1 = 1, 0, InStrRev(s, ss, ipos1 - 1, c))
                     occ = occ + 1
                 Loop Until occ >= nocc Or ipos1 = 0
                 lf_Instr = ipos1
@@ -489,9 +491,10 @@ endd:
             If nocc = 1 Then
                 lf_Instr = InStr(startpos, s, ss, c)
             Else ' next lines added for compatibility issues ... 28.4.03
-                ipos1 = startpos
+                ' Each further pass starts behind the last hit.
+                ipos1 = startpos - Len(ss)
                 Do
-                    ipos1 = InStr(ipos1, s, ss, c)
+                    ipos1 = InStr(ipos1 + Len(ss), s, ss, c)
                     occ = occ + 1
                 Loop Until occ >= nocc Or ipos1 = 0
                 lf_Instr = ipos1
@@ -618,10 +621,11 @@ endd:
             noi = noi + 1
             If noi <= offsetel Then
                 ' noch nicht gefunden
+                tok = lf_GetNextToken(ss, tok, pos1, dl, sdl)
             Else
                 i = noi - offsetel
                 ReDim Preserve items(i - 1)
-                If noi = nel Or nel < 0 Then
+                If noi = nel Then
                     If dl = " " Or tflag Then
                         items(i - 1) = Trim(Mid(ss, pos1))
                     Else
@@ -641,7 +645,7 @@ endd:
                     items(i - 1) = LCase(items(i - 1))
                 End If
             End If
-        Loop Until pos1 < 0 Or noi >= nel
+        Loop Until pos1 < 0 Or (nel >= 0 And noi >= nel)
         nel = noi
         Return items
     End Function
@@ -917,13 +921,14 @@ endd:
 
     Function lf_DirPath(ByVal dir As String) As DirectoryInfo
         ' Required: Imports System.IO
+        If Directory.Exists(dir) Then Return New DirectoryInfo(dir)
         Return Nothing
     End Function
     Function lf_locatedir(dirlist As List(Of String)) As DirectoryInfo
         ' Loop thru the directories to find the path.
         Dim path As DirectoryInfo = Nothing
         For Each p As String In dirlist
-            path = lf_DirPath(Dir())
+            path = lf_DirPath(p)
             ' If found exit the loop
             If Not path Is Nothing Then Exit For
         Next
@@ -1208,7 +1213,7 @@ endd:
     End Function
 
     Sub lf_WriteMemoryStreamToFile(ms As MemoryStream, f As String)
-        Using file1 As FileStream = New FileStream(f, FileMode.OpenOrCreate)
+        Using file1 As FileStream = New FileStream(f, FileMode.Create)
             ms.CopyTo(file1)
             file1.Flush()
         End Using
@@ -1217,25 +1222,48 @@ endd:
 
     Sub lf_SerObject(o As Object, f As String)
         ' serialze object to file
-        Dim fs As FileStream = New FileStream(f, FileMode.Create)
+        Using fs As FileStream = New FileStream(f, FileMode.Create)
 
-        Dim formatter As BinaryFormatter = New BinaryFormatter()
-        formatter.Serialize(fs, o)
-        fs.Close()
+            Dim formatter As BinaryFormatter = New BinaryFormatter()
+            formatter.Serialize(fs, o)
+        End Using
 
     End Sub
     Function lf_DeSerObject(f As String) As Object
-        ' de-serialze object from file
-        Dim fs As FileStream = New FileStream(f, FileMode.Open)
+        ' de-serialze object from file; only the types of the cached index are made
+        Using fs As FileStream = New FileStream(f, FileMode.Open)
 
-        Dim formatter As BinaryFormatter = New BinaryFormatter()
-        Dim o As Object
+            Dim formatter As BinaryFormatter = New BinaryFormatter() With {.Binder = New CacheTypesBinder}
+            Dim o As Object
 
-        o = formatter.Deserialize(fs)
-        fs.Close()
+            o = formatter.Deserialize(fs)
 
-        Return o
+            Return o
+        End Using
     End Function
+
+    ''' <summary>
+    ''' Binds only strings, integers and the generic lists and dictionaries of them that
+    ''' lf_SerObject writes for the full-text index; a file naming any other type is refused.
+    ''' </summary>
+    Private Class CacheTypesBinder
+        Inherits SerializationBinder
+
+        Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName, True)
+            If Not isCacheType(t) Then Throw New SerializationException("Type not allowed in cache: " & typeName)
+            Return t
+        End Function
+
+        Private Shared Function isCacheType(t As Type) As Boolean
+            If t Is EqualityComparer(Of String).Default.GetType Then Return True
+            If t.IsGenericType Then
+                Return {GetType(Dictionary(Of ,)), GetType(List(Of )), GetType(KeyValuePair(Of ,))}.Contains(t.GetGenericTypeDefinition) AndAlso
+                    t.GetGenericArguments.All(AddressOf isCacheType)
+            End If
+            Return t Is GetType(String) OrElse t Is GetType(Int32)
+        End Function
+    End Class
 
     Function lf_WildcardToRegex(pattern As String) As String
         Return "^" & System.Text.RegularExpressions.Regex.Escape(pattern).Replace("\*", ".*").Replace("\?", ".") & "$"

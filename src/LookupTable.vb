@@ -76,10 +76,9 @@ Public Class LookupTable
         ' it whenever rows come back.
         listResult = dbut.GetStringRecordList(sql, cn, 50000)
         If Me.numKeyFlag Then
-            ' Array slots are the ID values themselves, so IDs above Count + 10 do not fit. For
-            ' example, 40 rows give slots 0 to 50, and a row with ID 60 fails at the assignment
-            ' below, is logged and left out. Gaps between IDs leave Nothing slots.
-            ReDim Me.rowArray(listResult.Count + 10)
+            ' Array slots are the ID values themselves, so the array reaches up to the highest
+            ' ID. Gaps between IDs leave Nothing slots.
+            ReDim Me.rowArray(listResult.Select(Function(r) CInt(Val(r(0)))).DefaultIfEmpty(0).Max())
         End If
         Me.colNames = cn
 

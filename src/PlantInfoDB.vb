@@ -317,34 +317,32 @@ Public Class PlantInfoDB
         ' StartMain.ConnFlora or StartMain.ConnAnmerkungen, so after this sweep those shared
         ' connections have gone through that call too.
         If Not Me.disposedValue Then
-            ' Every field is dereferenced without a Nothing check, so all twenty-two Fill methods
-            ' must have run before Dispose. Otherwise a NullReferenceException stops the sweep
-            ' part-way and disposedValue is not set.
+            ' A table whose Fill method has not run is Nothing and skipped.
             If disposing Then
                 ' Lookup tables
-                arealBildung.Dispose()
-                ausbreitung.Dispose()
-                autoren.Dispose()
-                bluetezeiten.Dispose()
-                haeufigkeiten.Dispose()
-                lebensformen.Dispose()
-                schutz.Dispose()
-                schutz_grad.Dispose()
-                verbreitung.Dispose()
-                zeigerwerte.Dispose()
-                zeigerwerte_wertigkeiten.Dispose()
-                anmerkung.Dispose()
+                arealBildung?.Dispose()
+                ausbreitung?.Dispose()
+                autoren?.Dispose()
+                bluetezeiten?.Dispose()
+                haeufigkeiten?.Dispose()
+                lebensformen?.Dispose()
+                schutz?.Dispose()
+                schutz_grad?.Dispose()
+                verbreitung?.Dispose()
+                zeigerwerte?.Dispose()
+                zeigerwerte_wertigkeiten?.Dispose()
+                anmerkung?.Dispose()
                 ' Stammdaten
-                stamm_pflanzensystem_arealbildung.Dispose()
-                stamm_pflanzensystem_ausbreitung.Dispose()
-                stamm_pflanzensystem_bluetezeiten.Dispose()
-                stamm_pflanzensystem_dsynonyme.Dispose()
-                stamm_pflanzensystem_haeufigkeiten.Dispose()
-                stamm_pflanzensystem_lebensformen.Dispose()
-                stamm_pflanzensystem_lsynonyme.Dispose()
-                stamm_pflanzensystem_schutz.Dispose()
-                stamm_pflanzensystem_verbreitung.Dispose()
-                stamm_pflanzensystem_zeigerwerte.Dispose()
+                stamm_pflanzensystem_arealbildung?.Dispose()
+                stamm_pflanzensystem_ausbreitung?.Dispose()
+                stamm_pflanzensystem_bluetezeiten?.Dispose()
+                stamm_pflanzensystem_dsynonyme?.Dispose()
+                stamm_pflanzensystem_haeufigkeiten?.Dispose()
+                stamm_pflanzensystem_lebensformen?.Dispose()
+                stamm_pflanzensystem_lsynonyme?.Dispose()
+                stamm_pflanzensystem_schutz?.Dispose()
+                stamm_pflanzensystem_verbreitung?.Dispose()
+                stamm_pflanzensystem_zeigerwerte?.Dispose()
             End If
 
         End If

@@ -366,7 +366,7 @@ Public Class Setting
             ' and "gross" appended. For example, C:\SF\Artenbilder becomes
             ' C:\SF\Artenbilder\gross.
             testresdir = getfixedDirPath(mprgdir, "artenbilder")
-            If xExistsDir(testresdir) Then
+            If xExistsDir(testresdir, "artenbilder") Then
                 martbilddir = Path.Combine(testresdir, "gross")
             End If
         End If
@@ -375,7 +375,7 @@ Public Class Setting
             mbestbilddir = (New System.IO.DirectoryInfo(mbestbilddir)).FullName
         Else
             testresdir = getfixedDirPath(mprgdir, "bestimmungsbilder")
-            If xExistsDir(testresdir) Then
+            If xExistsDir(testresdir, "bestimmungsbilder") Then
                 mbestbilddir = Path.Combine(testresdir, "gross")
             End If
         End If
@@ -435,7 +435,7 @@ Public Class Setting
         Dim linput As String
         Dim key As String
         Dim opt As String
-        Dim f As StreamReader
+        Dim f As StreamReader = Nothing
         Dim option_Renamed As Boolean = True
         Dim fmetasyn As Boolean = False
         Dim flinktaxa As Boolean = False
@@ -519,7 +519,7 @@ Public Class Setting
             minfoTpl = getRscPath(minfoTpl)
 
         Catch ex As Exception
-
+            If f IsNot Nothing Then f.Close()
             log4.Error("Error in Setting.readsettings: " & ex.Message)
         End Try
 

@@ -72,8 +72,8 @@ Module StartMain
     End Sub
 
     ''' <summary>
-    ''' Each umlaut becomes its two-letter spelling and each accented E a plain E, e.g. "Größe"
-    ''' becomes "Groesse".
+    ''' Each umlaut becomes its two-letter spelling and each accented e a plain e of the same case,
+    ''' e.g. "Größe" becomes "Groesse".
     ''' </summary>
     Public Function ConvertUmlaute(ByVal t As String) As String
         t = Replace(t, "ö", "oe")
@@ -83,7 +83,7 @@ Module StartMain
         t = Replace(t, "Ä", "Ae")
         t = Replace(t, "Ü", "Ue")
         t = Replace(t, "È", "E")
-        t = Replace(t, "è", "E")
+        t = Replace(t, "è", "e")
         t = Replace(t, "é", "e")
         t = Replace(t, "É", "E")
 
@@ -175,6 +175,8 @@ Module StartMain
 
     Private Sub app_ThreadException(sender As Object, e As System.Threading.ThreadExceptionEventArgs)
         Console.WriteLine("Caught unhandled exception")
+        ' Written to the log once it is open; the start raises one before that.
+        Log?.WriteLog("Error in StartMain.app_ThreadException: " & e.Exception.Message)
     End Sub
 
     Public Sub StartShellCmd(f As String, Optional waitflag As Boolean = False)
@@ -190,6 +192,7 @@ Module StartMain
         Catch ex As Exception
             ' If the start fails, the error is shown and nothing is logged.
             Call ExceptionUtil.ShowException(ex, "")
+            proc.Dispose()
             Exit Sub
         End Try
 
@@ -203,6 +206,7 @@ Module StartMain
         End If
         Log.WriteLog(op)
         proc.WaitForExit()
+        proc.Dispose()
     End Sub
 
     ''' <summary>

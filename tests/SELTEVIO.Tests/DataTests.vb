@@ -12,6 +12,10 @@ Public Class DataTests
         Assert.Equal({"4", "5"}, StartMain.PiDB.StammPflanzensystemBluetezeitenProperty.GetValueList(7, "Blütezeiten").ToArray)
         Assert.Equal("In Nordamerika eingebürgert", StartMain.PiDB.StammPflanzensystemArealbildungProperty.GetValue(3, "Text"))
         Assert.Empty(StartMain.PiDB.StammPflanzensystemSchutzProperty.GetRecordList(3))
+        ' An ID far above the row count, as deleted rows leave.
+        Assert.Equal("sehr selten", StartMain.PiDB.HaeufigkeitenProperty.GetValue(20))
+        ' Tables whose Fill method has not run are skipped.
+        Call New PlantInfoDB().Dispose()
     End Sub
 
     <Fact>
@@ -50,6 +54,12 @@ Public Class DataTests
         Assert.True(db.ErrorFlagProperty)
         Assert.Contains("NoSuchTable", db.MsgProperty)
         Assert.Null(db.GetStringScalar("SELECT NoSuchColumn FROM Abb"))
+        Assert.True(db.ErrorFlagProperty)
+        Assert.Empty(db.GetStringList("SELECT * FROM NoSuchTable"))
+        Assert.True(db.ErrorFlagProperty)
+        Assert.Empty(db.GetStringRecord("SELECT * FROM NoSuchTable", {"ID"}))
+        Assert.True(db.ErrorFlagProperty)
+        Assert.Empty(db.GetObjectRecord("SELECT * FROM NoSuchTable", {"ID"}))
         Assert.True(db.ErrorFlagProperty)
         Dim dq As New DBSQL(StartMain.ConnFlora, "SELECT * FROM NoSuchTable")
         Assert.True(dq.ErrorFlagProperty)

@@ -51,6 +51,13 @@ Public Class PlantIndexTests
         f.txtFind.Text = "Gänse* rasen"
         f.btSearch.PerformClick()
         Assert.Equal({"Bellis perennis L."}, f.cbSearchresult.Items.Cast(Of Object).Select(Function(i) i.ToString).ToArray)
+        ' A term that matches nothing leaves nothing for the next term to narrow.
+        f.txtFind.Text = "xylem hagebutte"
+        f.btSearch.PerformClick()
+        Assert.Empty(f.cbSearchresult.Items)
+        f.txtFind.Text = "(rose"
+        f.btSearch.PerformClick()
+        Assert.Equal("nichts gefunden", f.cbSearchresult.Text)
         f.txtFind.Text = ""
     End Sub
 

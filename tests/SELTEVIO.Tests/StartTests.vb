@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports SELTEVIO
 
 Public Class StartTests
@@ -48,15 +49,21 @@ Public Class StartTests
         Assert.Equal(3, f.FlowLayoutPanel1.Controls.Count)
         TestApp.Raise(f.FlowLayoutPanel1.Controls(0), "OnClick", EventArgs.Empty)
         Dim p As FEPict = Global.SELTEVIO.My.Forms.FEPict
+        Dim orig = CType(GetType(FEPict).GetField("origImg", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(p), Bitmap)
         Assert.Equal("Bellis perennis (Zürich; 2001-04-12)", p.txtLegende.Text)
         Assert.Equal(640, p.PictureBox1.Image.Width)
         TestApp.Raise(p.PictureBox1, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal(960, p.PictureBox1.Image.Width)
+        Dim scaled As Image = p.PictureBox1.Image
         TestApp.Raise(p.PictureBox1, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal(320, p.PictureBox1.Image.Width)
+        ' The replaced scaled copy is released, the original only with the window.
+        Assert.Throws(Of ArgumentException)(Function() scaled.Width)
+        Assert.Equal(640, orig.Width)
         p.NumericUpDown1.Value = 5
         Assert.Equal(32, p.PictureBox1.Image.Width)
         p.Close()
+        Assert.Throws(Of ArgumentException)(Function() orig.Width)
     End Sub
 
     <Fact>
@@ -112,6 +119,11 @@ Public Class SettingTests
         Assert.Equal("// secondsää", s.GetCmt("cmdtimeout "))
         Assert.Equal(Path.Combine("Resources", "genus.rtf"), s.GenusTpl)
         Assert.Contains("PRGDIR=" & prg & " (error)", written)
+        ' A value that fails to read ends reading, and the ini is let go.
+        s = readIni("PRGDIR=" & prg & vbLf & "ARTENBILDER=" & StartMain.Sett.ArtBildDir & vbLf & "BESTIMMUNGSBILDER=" & StartMain.Sett.BestBildDir & vbLf &
+                    "DELCACHE=vielleicht" & vbLf, written)
+        Using New FileStream(s.IniFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+        End Using
     End Sub
 
 End Class

@@ -41,7 +41,7 @@ INSERT INTO Basis_Autoren VALUES (1, 'L.'), (2, 'Huds.');
 CREATE TABLE Basis_Blütezeiten (BlütezeitenID INT, BKurz TEXT, Blütezeit TEXT);
 INSERT INTO Basis_Blütezeiten VALUES (1, 'III', 'März'), (2, 'IV', 'April'), (3, 'V', 'Mai'), (4, 'VI', 'Juni'), (5, 'VII', 'Juli'), (6, 'VIII', 'August');
 CREATE TABLE Basis_Häufigkeiten (HäufigkeitenID INT, Häufigkeiten TEXT);
-INSERT INTO Basis_Häufigkeiten VALUES (1, 'gemein'), (2, 'verbreitet'), (3, 'zerstreut'), (4, 'selten');
+INSERT INTO Basis_Häufigkeiten VALUES (1, 'gemein'), (2, 'verbreitet'), (3, 'zerstreut'), (4, 'selten'), (20, 'sehr selten');
 CREATE TABLE Basis_Lebensformen (LebensformenID INT, Lebensformen TEXT);
 INSERT INTO Basis_Lebensformen VALUES (1, 'Hemikryptophyt'), (2, 'Nanophanerophyt'), (3, 'Geophyt');
 CREATE TABLE Basis_Schutz (SchutzID INT, Schutz TEXT);
@@ -65,7 +65,7 @@ INSERT INTO Stamm_Pflanzensystem_Blütezeiten VALUES (3, 1), (3, 2), (5, 2), (5,
 CREATE TABLE Stamm_Pflanzensystem_DSynonyme (ArtID INT, Text TEXT);
 INSERT INTO Stamm_Pflanzensystem_DSynonyme VALUES (3, 'Maßliebchen'), (5, 'Kuhblume'), (7, 'Bergwohlverleih');
 CREATE TABLE Stamm_Pflanzensystem_Häufigkeiten (ArtID INT, Häufigkeiten INT);
-INSERT INTO Stamm_Pflanzensystem_Häufigkeiten VALUES (3, 1), (5, 1), (7, 4), (12, 2), (13, 3), (15, 2);
+INSERT INTO Stamm_Pflanzensystem_Häufigkeiten VALUES (3, 1), (5, 1), (7, 4), (12, 2), (13, 20), (15, 2);
 CREATE TABLE Stamm_Pflanzensystem_Lebensformen (ArtID INT, Lebensformen INT);
 INSERT INTO Stamm_Pflanzensystem_Lebensformen VALUES (3, 1), (5, 1), (7, 1), (12, 2), (13, 2), (15, 1);
 CREATE TABLE Stamm_Pflanzensystem_LSynonyme (ArtID INT, Text TEXT);
