@@ -1,5 +1,5 @@
 Imports log4net
-Imports LFUtilities.Util
+Imports LfUtilities.Util
 Imports System.Security.Cryptography
 Imports System.Data.Common
 Imports System.Data.OleDb

@@ -1,4 +1,4 @@
-Imports Log4Net
+Imports log4net
 Imports LfUtilities.Util
 Imports LfUtilities
 

@@ -3,11 +3,8 @@ Imports LfUtilities
 Imports LfUtilities.Util
 Imports log4net
 Imports System.Reflection
-Imports SELTEVIO.FProgress
 Imports System.Collections.Generic
 Imports System.Data.OleDb
-Imports SELTEVIO.LFTypes
-Imports SELTEVIO.SeltevioMerkmale
 ''' <summary>
 ''' Builds the genus text for one Stamm_Pflanzensystem_BratatorFitschen row during construction.
 ''' GenusTextProperty holds the filled template.

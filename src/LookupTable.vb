@@ -4,7 +4,6 @@ Imports LfUtilities.Util
 Imports log4net
 Imports System.Reflection
 Imports System.Data.OleDb
-Imports SELTEVIO.LFTypes
 
 ''' <summary>
 ''' Holds one database table in one of three modes, chosen by constructor. The first is the whole

@@ -4,7 +4,6 @@ Imports LfUtilities.Util
 Imports log4net
 Imports System.Reflection
 Imports System.Data.OleDb
-Imports SELTEVIO.LFTypes
 
 ''' <summary>
 ''' Holds every lookup table the forms read. Basis tables and Anmerkung are read whole when their
