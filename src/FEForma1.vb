@@ -608,7 +608,6 @@ Public Class FEForma1
 #End Region
 
     Private Sub Richtextbox1_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles RichTextBox1.MouseDoubleClick
-        Trim(RichTextBox1.SelectedText).Trim()
         LookupGlossary("", True)
     End Sub
 

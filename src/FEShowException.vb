@@ -172,9 +172,6 @@ Public Class FEShowException
 
         Dim sf As Diagnostics.StackFrame
         Dim met As MethodBase
-        Dim tp As Type
-
-        tp = Me.GetType
 
         ' An exception that was never thrown has no frames, so the name stays "Unknown".
         say = st.FrameCount

@@ -113,7 +113,6 @@ Public Class FullTextIndex
         ' index.
         Dim mcol = From w In _wordfreq.Keys.ToList Select New With {.w = w, .matches = sr.Matches(w)}
         Dim mc2 = From m In mcol Where m.matches.Count > 0 Select m.w
-        Dim idsresult = New List(Of Int32)
         Dim found As Boolean = False
         For Each w As String In mc2
             If _idx.ContainsKey(w) Then

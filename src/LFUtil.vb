@@ -160,7 +160,7 @@ Module LFUtil
         lf_CheckNumeric = True
     End Function
     Function lf_InstrCount(ByVal source As String, ByVal search As String, Optional ByVal start As Long = 1, Optional ByVal c As CompareMethod = CompareMethod.Text) As Long
-        Dim i, x, n As Long
+        Dim x, n As Long
         If lf_IsEmpty(source) Or lf_IsEmpty(search) Then
             n = 0
         Else
@@ -243,7 +243,7 @@ Module LFUtil
         End If
     End Function
     Function lf_Remove(ByVal s As String, startpos As Long, N As Long, Optional ByVal keeplenflag As Boolean = False) As String
-        Dim ls, s1 As String
+        Dim s1 As String
         Dim li As Long
         li = Len(s)
         s1 = s
@@ -547,7 +547,7 @@ endd:
 
     Function lf_getLongestWord(s As String) As String
         Dim sa() As String
-        Dim l, itemlen As Long
+        Dim itemlen As Long
         Dim maxlen As Long
         Dim item As String
         lf_getLongestWord = s
@@ -941,7 +941,6 @@ endd:
 
             Dim rootDir As New DirectoryInfo(DirPath)
             Dim ReturnDir As DirectoryInfo = Nothing
-            Dim dirList As New ArrayList
             Dim directories() As FileSystemInfo
             Dim d As DirectoryInfo
             Dim i As Integer
@@ -994,10 +993,8 @@ endd:
 
             Dim rootDir As New DirectoryInfo(DirPath)
             Dim ReturnFile As FileInfo = Nothing
-            Dim dirList As New ArrayList
             Dim dirs() As FileSystemInfo
             Dim files() As FileSystemInfo
-            Dim thisdir As DirectoryInfo
             Dim i As Integer
             Dim thisfile As FileInfo
 
@@ -1078,8 +1075,6 @@ endd:
             Do
                 s1 = lf_GetSubstr(lf_ReplaceFix, spos, epos)
                 x1 = ""
-                Dim r As Integer = InStr(s1, Chr(13))
-                Dim n As Integer = InStr(s1, Chr(10))
                 ' CR /LF müssen zurückbehalten werden !
                 If lf_Instr(s1, Chr(13)) > 0 Then x1 = x1 & Chr(13)
                 If InStr(s1, Chr(10)) > 0 Then x1 = x1 & Chr(10)

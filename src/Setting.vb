@@ -400,7 +400,6 @@ Public Class Setting
                     strb.AppendLine(l)
                 Else
                     key = GetCmdKey(l, "=").Trim.ToUpper
-                    Dim opt As String = GetCmdOption(l, "=").Trim
                     If key.Equals("PRGDIR") Then
                         strb.AppendLine(key & "=" & mprgdir)
                     ElseIf key.Equals("ARTENBILDER") Then
