@@ -196,7 +196,7 @@ Public Class DBUtil
         Catch ex As Exception
             log4.Error("Error in DBUtil.GetDataReader: " & ex.Message)
             If StopOnErrFlagProperty Then MsgBox(ex.Message)
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
 
@@ -224,7 +224,7 @@ Public Class DBUtil
         Catch ex As Exception
             log4.Error("Error in DBUtil.GetStringScalar: " & ex.Message)
             If StopOnErrFlagProperty Then MsgBox(ex.Message)
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
         Return (sret)
@@ -250,7 +250,7 @@ Public Class DBUtil
         Catch ex As Exception
             log4.Error("Error in DBUtil.GetObjectScalar: " & ex.Message)
             If StopOnErrFlagProperty Then MsgBox(ex.Message)
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
         Return (sret)
@@ -397,7 +397,7 @@ Public Class DBUtil
             If StopOnErrFlagProperty Then
                 MsgBox(ex.Message)
             End If
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
         Return (objc)
@@ -499,7 +499,7 @@ Public Class DBUtil
             If StopOnErrFlagProperty Then
                 MsgBox(ex.Message)
             End If
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
     End Sub
@@ -586,7 +586,7 @@ Public Class DBUtil
         Catch ex As Exception
             log4.Error("Error in DBUtil.ExecSql: " & ex.Message)
             If StopOnErrFlagProperty Then MsgBox(ex.Message)
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
     End Sub
@@ -638,7 +638,7 @@ Public Class DBUtil
         Catch ex As Exception
             log4.Error("Error in DBUtil.AddPar: " & ex.Message)
             If StopOnErrFlagProperty Then MsgBox(ex.Message)
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
     End Sub
@@ -674,7 +674,7 @@ Public Class DBUtil
         Catch ex As Exception
             log4.Error("Error in DBUtil.AddPar: " & ex.Message)
             If StopOnErrFlagProperty Then MsgBox(ex.Message)
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
     End Sub
@@ -710,7 +710,7 @@ Public Class DBUtil
             If StopOnErrFlagProperty Then
                 MsgBox(ex.Message)
             End If
-            msg = ex.Message.ToString
+            msg = ex.Message
             errorFlag = True
         End Try
     End Sub
@@ -726,7 +726,7 @@ Public Class DBUtil
 
         ' The default name is the upper-cased table name plus ".XML", resolved against the current
         ' directory; for example, table "Orders" gives "ORDERS.XML".
-        If IsEmpty(filename) Then filename = dt.TableName.ToString.ToUpper & ".XML"
+        If IsEmpty(filename) Then filename = dt.TableName.ToUpper & ".XML"
         dt.WriteXml(filename)
   End Sub
 
@@ -735,7 +735,7 @@ Public Class DBUtil
 
         ' ToTable copies only the rows, in the order, visible through the view. The default name
         ' gets a "dv" prefix, for example "dvORDERS.XML".
-        If IsEmpty(filename) Then filename = "dv" & dv.Table.TableName.ToString.ToUpper & ".XML"
+        If IsEmpty(filename) Then filename = "dv" & dv.Table.TableName.ToUpper & ".XML"
         dv.ToTable.WriteXml(filename)
     End Sub
 

@@ -276,7 +276,7 @@ Public Class DBSQL
             errorFlag = False
         Catch ex As Exception
             log4.Error("Error in DBSQL.LoadData: " & ex.Message)
-            errorMessage = ex.Message.ToString
+            errorMessage = ex.Message
             errorFlag = True
         End Try
         ' The view is rebuilt even after a failed fill, so SetFilter and SetSort always have a
@@ -342,7 +342,7 @@ Public Class DBSQL
         Catch ex As Exception
             ' A failure is recorded in the error flag and message instead of being thrown.
             log4.Error("Error in DBSQL.AddPar: " & ex.Message)
-            errorMessage = ex.Message.ToString
+            errorMessage = ex.Message
             errorFlag = True
         End Try
     End Sub

@@ -58,7 +58,7 @@ Public Class FEForma1
     End Sub
 
     Public Sub SetFlt()
-        Dim fltstr As String = txtFilter.Text.ToString.Trim
+        Dim fltstr As String = txtFilter.Text.Trim
         Dim sqlflt As String
         resetmessage()
         ' If the box was clear, this raises CheckedChanged, whose handler runs SetFlt once more
@@ -312,7 +312,7 @@ Public Class FEForma1
     End Sub
 
     Private Sub btSetFilter_Click(sender As Object, e As EventArgs) Handles btSetFilter.Click
-        If txtFilter.Text.ToString.Length > 0 Then
+        If txtFilter.Text.Length > 0 Then
             If ckFilter.Checked = False Then
                 ckFilter.Checked = True
             End If
@@ -323,7 +323,7 @@ Public Class FEForma1
     End Sub
 
     Private Sub HelpToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles HelpToolStripMenuItem1.Click
-        Dim readmedoc As Object = StartMain.Sett.getRscPath("readme.pdf")
+        Dim readmedoc As String = StartMain.Sett.getRscPath("readme.pdf")
         Process.Start(readmedoc)
     End Sub
 
@@ -511,8 +511,8 @@ Public Class FEForma1
             ' scaled down. Example: 1600x1200 in an 812x612 panel gives scaleW 2.0 and scaleH 2.0,
             ' so the result is 800x600. An image of 400x1000 in the same panel gives scaleW 0.5
             ' and scaleH about 1.667, so the result is 240x600.
-            scaleW = CType(img.Width(), Double) / CType(FlowLayoutPanel1.Width - 12, Double)
-            scaleH = CType(img.Height(), Double) / CType(FlowLayoutPanel1.Height - 12, Double)
+            scaleW = img.Width / (FlowLayoutPanel1.Width - 12)
+            scaleH = img.Height / (FlowLayoutPanel1.Height - 12)
 
             Dim bm As Bitmap
             If scaleW > 1 Or scaleH > 1 Then
@@ -754,10 +754,10 @@ Public Class FEForma1
             ' Each word is passed through AlltrimSet("*?"). If "*" or "?" still remains, the typed
             ' text is dropped and the RichTextBox selection is used instead, wrapped in double
             ' quotes.
-            Dim parts() As Object = txt.Split(CType(" ", Char))
+            Dim parts() As String = txt.Split(" "c)
             Dim w As String
             For i As Integer = 0 To parts.Length - 1
-                w = CStr(parts(i))
+                w = parts(i)
                 ret &= " " & w.AlltrimSet("*?")
             Next
             ret = ret.Trim
@@ -794,7 +794,7 @@ Public Class FEForma1
         If t.Trim.Length > 0 Then obj = StartMain.Gl.Search(t)
         If obj Is Nothing Then
             Dim suchterms() As String
-            suchterms = t.Split(CType(" ", Char))
+            suchterms = t.Split(" "c)
             If suchterms(0).Trim.Length > 0 Then obj = StartMain.Gl.Search(suchterms(0).Trim)
         End If
         If obj Is Nothing Then
@@ -925,12 +925,12 @@ Public Class FEForma1
     End Sub
 
     Private Sub enabledisable()
-        If LFUtil.lf_IsEmpty(CStr(getSearchText(False))) Then
+        If LFUtil.lf_IsEmpty(getSearchText(False)) Then
             btGlossary.Enabled = False
         Else
             btGlossary.Enabled = True
         End If
-        If LFUtil.lf_IsEmpty(CStr(getSearchText(True))) Then
+        If LFUtil.lf_IsEmpty(getSearchText(True)) Then
             btGoogle.Enabled = False
         Else
             btGoogle.Enabled = True
@@ -956,17 +956,14 @@ Public Class FEForma1
     End Sub
 
     Private Sub ProgramToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProgramToolStripMenuItem.Click
-        Dim pp As Object = StartMain.Sett.HomeDir
-        Process.Start("explorer.exe", pp)
+        Process.Start("explorer.exe", StartMain.Sett.HomeDir)
     End Sub
 
     Private Sub ProgrammDatenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProgrammDatenToolStripMenuItem.Click
-        Dim pp As Object = StartMain.PrgDataDir
-        Process.Start("explorer.exe", pp)
+        Process.Start("explorer.exe", StartMain.PrgDataDir)
     End Sub
 
     Private Sub UserDatenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UserDatenToolStripMenuItem.Click
-        Dim pp As Object = StartMain.UserDataDir
-        Process.Start("explorer.exe", pp)
+        Process.Start("explorer.exe", StartMain.UserDataDir)
     End Sub
 End Class

@@ -194,8 +194,8 @@ Public Class FullTextIndex
         Dim toks As String() = Regex.Split(t, "\W+")
         Dim tk As String
         Dim tokl = New List(Of String)
-        For Each tk1 As Object In toks
-            tk = CType(tk1, String).ToUpper
+        For Each tk1 As String In toks
+            tk = tk1.ToUpper
             tk = LFUtil.lf_AlltrimSet(tk, " ()$£[]_-,;." & vbCrLf & vbTab)
             If tk.Length >= minlen Then
                 ' Tokens are compared after upper-casing, so stop words must be supplied in upper

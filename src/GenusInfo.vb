@@ -55,16 +55,16 @@ Public Class GenusInfo
   Public Sub New(ByVal id As Integer)
 
     Me.dbut = New DBUtil(StartMain.ConnFlora)
-    Dim sqlObj As Object
+    Dim sql As String
 
     cn = New List(Of String)
     Me.divinfo = New List(Of String)
     Me.synlist = New List(Of String)
 
-    sqlObj = "Select * from Stamm_Pflanzensystem_BratatorFitschen WHERE ID = " & id
+    sql = "Select * from Stamm_Pflanzensystem_BratatorFitschen WHERE ID = " & id
     Me.id = id
 
-    genusInfo = dbut.GetObjectCollection(sqlObj, cn)
+    genusInfo = dbut.GetObjectCollection(sql, cn)
     lname = getValue("LATNAME")
     lnameVollst = lname & " " & getValue("AUTOR")
 

@@ -1275,7 +1275,7 @@ endd:
     End Function
 
     Function lf_GetFullName(f As String) As String
-        Dim fi As Object = New IO.FileInfo(f)
+        Dim fi As New IO.FileInfo(f)
         Return fi.FullName
     End Function
     Function lf_LocateFile(ByVal f As String, Optional appname As String = "") As String

@@ -98,7 +98,7 @@ Public Class SpecInfo
         Dim lm As New List(Of String)
         Dim i As Integer = 0
         Dim ll As New List(Of List(Of String))
-        Dim sql As Object = "Select * from Stamm_Pflanzensystem_BratatorFitschen WHERE ID = " & id
+        Dim sql As String = "Select * from Stamm_Pflanzensystem_BratatorFitschen WHERE ID = " & id
         Me.id = id
         specInfo = dbut.GetObjectCollection(sql, cn)
         lname = getValue("LATNAME")
