@@ -27,7 +27,6 @@ Public Class Bestimmungsbilder
         Dim Query As String = "SELECT ID, xBild, yBild, Name from Abb"
         Dim id As Int16 = 0
         Dim namedi As String
-        Dim xerg, yerg As Short
         Dim liste As List(Of List(Of String)) 'Liste der Zeilen
         Dim liste1 As List(Of String) 'Liste der Spalten in Einer Zeile '
         Dim feldnamen As String()
@@ -35,8 +34,6 @@ Public Class Bestimmungsbilder
         For Each liste1 In liste
             Try
                 id = liste1.Item(0)
-                xerg = liste1.Item(1)
-                yerg = liste1.Item(2)
                 namedi = liste1.Item(3)
                 ' Both bounds are inclusive, and if xBild exceeds yBild the row maps nothing. A
                 ' later row overwrites numbers an earlier row already claimed.

@@ -452,8 +452,7 @@ Public Class DBUtil
 
     Public Function GetStringRecordList(ByVal cn As String()) As List(Of List(Of String))
         ' Passes no SQL text, for use after SetCMD and AddPar.
-        Dim lrec As List(Of List(Of String)) = GetStringRecordList(Nothing, cn)
-        Return (lrec)
+        Return GetStringRecordList(Nothing, cn)
     End Function
 
 
@@ -529,8 +528,7 @@ Public Class DBUtil
     ' GetStringRecord Abfrage, Rückgabe eines Feldes aus dem ersten Datensatz
     '-------------------------------------------------------------------------------
     Public Function GetStringRecord(ByVal cn As String()) As List(Of String)
-        Dim lrec As List(Of String) = GetStringRecord(Nothing, cn)
-        Return (lrec)
+        Return GetStringRecord(Nothing, cn)
     End Function
 
     '-------------------------------------------------------------------------------

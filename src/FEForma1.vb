@@ -159,8 +159,6 @@ Public Class FEForma1
     End Sub
 
     Private Sub loadText(txt As String, Optional showflag As Boolean = True)
-        Dim origin As Point
-        origin = New Point(1, 1)
         Me.resetmessage()
         RichTextBox1.Hide()
         RichTextBox1.Text = ""

@@ -157,9 +157,8 @@ Public Class FEShowException
     End Sub
 
     Private Sub btInnerEx_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btInnerEx.Click
-        Dim ez As Exception = exc.InnerException
         ' Each nested dialog starts on Message and can open the next level in turn.
-        Dim frv As New FEShowException(ez)
+        Dim frv As New FEShowException(exc.InnerException)
         frv.ShowDialog()
         frv.Dispose()
 
@@ -168,14 +167,12 @@ Public Class FEShowException
     Private Function getExecutingMethodName() As String
         Dim methodName As String = "Unknown"
         Dim st As New Diagnostics.StackTrace(exc, True)
-        Dim say As Integer
 
         Dim sf As Diagnostics.StackFrame
         Dim met As MethodBase
 
         ' An exception that was never thrown has no frames, so the name stays "Unknown".
-        say = st.FrameCount
-        If say > 0 Then
+        If st.FrameCount > 0 Then
             ' Frame 0 is where the exception was thrown. The last frame is the outermost method it
             ' passed through, so that method names the title.
             sf = st.GetFrame(st.FrameCount - 1)

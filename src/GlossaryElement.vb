@@ -16,10 +16,7 @@ Public Class GlossaryElement
     ''' <summary> Term des Glossareintrags </summary>
     Public Property Term() As String
         Get
-            Dim che As String
-
-            che = mterm
-            Return che
+            Return mterm
         End Get
         Set(ByVal Value As String)
             mterm = Value

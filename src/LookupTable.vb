@@ -216,7 +216,6 @@ Public Class LookupTable
     ''' only in the log.
     ''' </summary>
     Public Function GetValue(ByVal idkey() As String, Optional ByVal colName As String = "") As String
-        Dim valObj As Object
         Dim value As String = ""
         Dim rowkey As String = ""
 
@@ -234,8 +233,7 @@ Public Class LookupTable
                     rowkey = rowkey & "/" & key.ToUpper().Trim()
                 End If
             Next
-            valObj = CType(rowColl(rowkey), Collection)(colName.ToUpper().Trim())
-            value = valObj
+            value = CType(rowColl(rowkey), Collection)(colName.ToUpper().Trim())
         Catch ex As Exception
             log4.Error("Error in LookupTable.GetValue: " & ex.Message)
         End Try
@@ -245,7 +243,6 @@ Public Class LookupTable
 
     ' related to: GetValue(ByVal idkey() As String, [ByVal colName As String = ""])
     Public Function GetValue(ByVal idkey As String, Optional ByVal colName As String = "") As String
-        Dim valObj As Object
         Dim value As String = ""
 
         If lf_IsEmpty(colName) Then
@@ -253,8 +250,7 @@ Public Class LookupTable
         End If
 
         Try
-            valObj = CType(rowColl(idkey), Collection)(colName.ToUpper().Trim())
-            value = valObj
+            value = CType(rowColl(idkey), Collection)(colName.ToUpper().Trim())
         Catch ex As Exception
             log4.Error("Error in LookupTable.GetValue: " & ex.Message)
         End Try
@@ -264,7 +260,6 @@ Public Class LookupTable
 
     ' related to: GetValue([ByVal idkey() As String], [ByVal colname As String = ""])
     Public Function GetValue(ByVal id As Integer, Optional ByVal colName As String = "") As String
-        Dim valObj As Object
         Dim value As String = ""
         Dim sql As String
 
@@ -279,8 +274,7 @@ Public Class LookupTable
             End If
 
             Try
-                valObj = rowArray(id)(colName.ToUpper().Trim())
-                value = valObj
+                value = rowArray(id)(colName.ToUpper().Trim())
             Catch ex As Exception
                 log4.Error("Error in LookupTable.GetValue: " & ex.Message)
             End Try
