@@ -259,7 +259,7 @@ Public Class DBUtil
     '-------------------------------------------------------------------------------
     ' get value from reader, use field name as index
     '-------------------------------------------------------------------------------
-    Public Function GetOjectValue(ByRef dr As DbDataReader, ByVal k As String) As Object
+    Public Function GetObjectValue(ByRef dr As DbDataReader, ByVal k As String) As Object
         Dim val As Object = Nothing
         If (dr.HasRows AndAlso Not IsEmpty(dr(k))) Then val = dr(k)
         Return (val)
@@ -268,7 +268,7 @@ Public Class DBUtil
     '-------------------------------------------------------------------------------
     ' get value from reader, use field number as index
     '-------------------------------------------------------------------------------
-    Public Function GetOjectValue(ByRef dr As DbDataReader, ByVal k As Int32) As Object
+    Public Function GetObjectValue(ByRef dr As DbDataReader, ByVal k As Int32) As Object
         Dim val As Object = Nothing
         If (dr.HasRows AndAlso Not IsEmpty(dr(k))) Then val = dr(k)
         Return (val)
@@ -556,7 +556,7 @@ Public Class DBUtil
         dr.Read()
         Dim rec As New List(Of Object)
         For Each na In cn
-            val = GetOjectValue(dr, na)
+            val = GetObjectValue(dr, na)
             rec.Add(val)
         Next
         dr.Close()

@@ -465,7 +465,7 @@ Public Class FEForma1
         FEWeb.WebBrowser1.Url = New System.Uri(weburl)
         FEWeb.WebBrowser1.AllowNavigation = True
         FEWeb.HideButtons()
-        FEWeb.ShowButtons2()
+        FEWeb.ShowButtons()
         FEWeb.Size = fteWinSize
         FEWeb.Show()
         FEWeb.Activate()
@@ -480,7 +480,7 @@ Public Class FEForma1
         FEWeb.WebBrowser1.Url = New System.Uri(weburl)
         FEWeb.WebBrowser1.AllowNavigation = True
         FEWeb.HideButtons()
-        FEWeb.ShowButtons2()
+        FEWeb.ShowButtons()
         FEWeb.Size = fteWinSize
         FEWeb.Show()
         FEWeb.Activate()

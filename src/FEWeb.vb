@@ -7,7 +7,7 @@ Public Class FEWeb
         btForward.Visible = False
     End Sub
 
-    Public Sub ShowButtons2()
+    Public Sub ShowButtons()
         btBack.Visible = True
         btForward.Visible = True
     End Sub

@@ -231,25 +231,25 @@ Public Class FullTextIndex
         Dim sql As String = "select ID, THISHIRARCHIE, LATNAME from  [Stamm_Pflanzensystem_BratatorFitschen] where THISHIRARCHIE > 7"
         Dim l As List(Of String) = dbut.GetStringList(sql, "")
         Dim id As Int32 = 0
-        Dim bemerk As String = ""
+        Dim lnameVollst As String = ""
         Try
 
             For Each idstr As String In l
                 ' A non-numeric entry throws here and ends the whole loop through the Catch.
                 id = CType(idstr.Trim, Int32)
-                Dim spi3 = New SpecInfo(id, True)
+                Dim specrec = New SpecInfo(id, True)
 
-                bemerk = spi3.LnameVollstProperty.Trim
+                lnameVollst = specrec.LnameVollstProperty.Trim
                 ' Names starting with "[" or of 4 characters or fewer are skipped, leaving that
                 ' species without a name and without index entries.
-                If Not bemerk.StartsWith("[") And bemerk.Length > 4 Then
-                    Me.IdLatName(id) = bemerk
-                    Dim tokl As List(Of String) = getWordList(spi3.SpecFullTextProperty, minlen)
+                If Not lnameVollst.StartsWith("[") And lnameVollst.Length > 4 Then
+                    Me.IdLatName(id) = lnameVollst
+                    Dim tokl As List(Of String) = getWordList(specrec.SpecFullTextProperty, minlen)
                     If tokl.Count > 0 Then
                         addToDict(tokl, id)
                     End If
                 Else
-                    Debug.Print("rejecting: " & bemerk)
+                    Debug.Print("rejecting: " & lnameVollst)
                 End If
             Next
             ' Set only after every row has been processed.

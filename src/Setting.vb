@@ -385,7 +385,7 @@ Public Class Setting
         ' upper-cased key. The marker line and everything after it are copied unchanged.
         If mChangedFlag Then
             'rewritefile
-            Dim ch As Object = False
+            Dim foundFile As Boolean = False
             Dim key As String
 
 
@@ -394,9 +394,9 @@ Public Class Setting
             Dim strb As New StringBuilder
             For Each l As String In lines
                 If LfUtilities.Util.Match(l, "#\s*FILE\s*", False, True, False) Then
-                    ch = True
+                    foundFile = True
                 End If
-                If ch Then
+                If foundFile Then
                     strb.AppendLine(l)
                 Else
                     key = GetCmdKey(l, "=").Trim.ToUpper
@@ -435,7 +435,7 @@ Public Class Setting
         Dim key As String
         Dim opt As String
         Dim f As StreamReader = Nothing
-        Dim option_Renamed As Boolean = True
+        Dim foption As Boolean = True
         Dim fmetasyn As Boolean = False
         Dim flinktaxa As Boolean = False
         Dim prgsetting As String
@@ -497,7 +497,7 @@ Public Class Setting
                             mspeciesTpl = opt
                         ElseIf key = "INFOTPL" Then
                             minfoTpl = opt
-                        ElseIf option_Renamed Then
+                        ElseIf foption Then
                             ' Keys not listed above go into the options collection.
                             AddOption(key, opt)
                         ElseIf fmetasyn Then

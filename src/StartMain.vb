@@ -127,11 +127,11 @@ Module StartMain
 
     Public Function ScreenResolution() As Integer()
         Dim width As Integer
-        Dim hight As Integer
+        Dim height As Integer
 
         width = Screen.PrimaryScreen.Bounds.Width
-        hight = Screen.PrimaryScreen.Bounds.Height
-        ScreenResolution = {width, hight}
+        height = Screen.PrimaryScreen.Bounds.Height
+        ScreenResolution = {width, height}
     End Function
 
     Public Sub CheckInst()

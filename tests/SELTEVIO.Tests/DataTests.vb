@@ -1,7 +1,7 @@
 Imports SELTEVIO
 
 Public Class DataTests
-    Private ReadOnly f As FEForma1 = TestApp.Main1()
+    Private ReadOnly f As FEForma1 = TestApp.MainWindow()
 
     <Fact>
     Public Sub Lookups_NumberedTableCompositeKeyAndStammQuery()

@@ -1,7 +1,7 @@
 Imports SELTEVIO
 
 Public Class GlossaryTests
-    Private ReadOnly f As FEForma1 = TestApp.Main1()
+    Private ReadOnly f As FEForma1 = TestApp.MainWindow()
 
     Private Function shownTerms() As String()
         Return Global.SELTEVIO.My.Forms.FEForma3.lbTerms.Items.Cast(Of Object).Select(Function(i) i.ToString).ToArray

@@ -2,7 +2,7 @@ Imports System.Drawing.Printing
 Imports SELTEVIO
 
 Public Class MenuJobTests
-    Private ReadOnly f As FEForma1 = TestApp.Main1()
+    Private ReadOnly f As FEForma1 = TestApp.MainWindow()
 
     <Fact>
     Public Sub ExportPictureData_WritesOneRowAPicture()

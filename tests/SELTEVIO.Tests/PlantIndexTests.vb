@@ -1,7 +1,7 @@
 Imports SELTEVIO
 
 Public Class PlantIndexTests
-    Private ReadOnly f As FEForma1 = TestApp.Main1()
+    Private ReadOnly f As FEForma1 = TestApp.MainWindow()
 
     <Fact>
     Public Sub Genus_ShowsItsTextAndFillsTheSpeciesList()

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports SELTEVIO
 
 Public Class StartTests
-    Private ReadOnly f As FEForma1 = TestApp.Main1()
+    Private ReadOnly f As FEForma1 = TestApp.MainWindow()
 
     <Fact>
     Public Sub Start_OpensTheMainWindowWithTheGenusList()
@@ -83,7 +83,7 @@ Public Class StartTests
 End Class
 
 Public Class SettingTests
-    Private ReadOnly f As FEForma1 = TestApp.Main1()
+    Private ReadOnly f As FEForma1 = TestApp.MainWindow()
 
     ''' <summary>
     ''' Reads ini from a folder of its own, found there first as it is in the working folder.

@@ -8,7 +8,7 @@ Imports System.Reflection
 Friend Module TestApp
     Private started As Boolean
 
-    Friend Function Main1() As SELTEVIO.FEForma1
+    Friend Function MainWindow() As SELTEVIO.FEForma1
         If Not started Then
             started = True
             ' Mono 6.8 may abort at exit when xunit's shutdown watchdog starts the process's first

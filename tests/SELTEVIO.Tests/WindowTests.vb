@@ -1,7 +1,7 @@
 Imports SELTEVIO
 
 Public Class WindowTests
-    Private ReadOnly f As FEForma1 = TestApp.Main1()
+    Private ReadOnly f As FEForma1 = TestApp.MainWindow()
 
     <Fact>
     Public Sub Settings_ShowsTheSettingsInAPropertyGrid()
