@@ -139,11 +139,11 @@ Public Class FullTextIndex
         Dim qterms = q.Split(New Char() {" "c})
         Dim srlist As List(Of Int32)
         _searchIdList = Nothing
-        ' Index keys are upper case, so terms are upper-cased; terms under 3 characters, including
-        ' empty ones from repeated spaces, are ignored.
+        ' Index keys are upper case, so terms are upper-cased; terms shorter than the index's words
+        ' (minlen), including empty ones from repeated spaces, are ignored.
         For Each qterm As String In qterms
             qterm = qterm.ToUpper.Trim
-            If qterm.Length >= 3 Then
+            If qterm.Length >= minlen Then
                 ' An exact key is tried first; only unknown words go through the slower wildcard
                 ' scan.
                 If _idx.ContainsKey(qterm) Then
