@@ -59,8 +59,6 @@ Public Class FullTextIndex
     Public Sub New(stopWords As List(Of String), minlen As Int32)
         Me.stopWords = stopWords
         Me.minlen = minlen
-        _wordfreq = New Dictionary(Of String, Integer)
-        _idx = New Dictionary(Of String, List(Of Int32))
         ' Cached files take priority; the database is read only when they are missing or fail the
         ' size checks in deSerialize.
         deSerialize()
